@@ -20,11 +20,13 @@ Public Class TrajectoryCalculator
     ''' </summary>
     Public Function location_times(ByVal n As Integer) As List(Of locations_per_sec)
         Dim radians As Double = angle * Math.PI / 180
+        Dim vx As Double = speed * Math.Cos(radians)
+        Dim vy As Double = speed * Math.Sin(radians)
         Dim path As New List(Of locations_per_sec)
         Dim k As Integer = 0
         Do
             Dim t As Double = k / n
-            path.Add(New locations_per_sec With {.XLoc = speed * Math.Cos(radians) * t, .YLoc = speed * Math.Sin(radians) * t - 9.8 * t * t / 2})
+            path.Add(New locations_per_sec With {.XLoc = vx * t, .YLoc = vy * t - 9.8 * t * t / 2})
             k += 1
         Loop Until k > 1 And path(k - 1).YLoc <= 0
         Return path
