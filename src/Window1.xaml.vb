@@ -55,6 +55,7 @@ Partial Public Class CannonGameWindow
                 If arrow.Margin.Bottom <= 10 And arrow.Margin.Right >= battleField.Width - bound - 13 And arrow.Margin.Right <= battleField.Width - bound + 13 Then
                     i = 0
                     arrow.Visibility = Visibility.Hidden
+                    timer.Stop()
                     good.Play()
                     If MsgBox("You win!" & vbCrLf & "Play again?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         ' A new round always starts with the left player firing.
@@ -66,7 +67,7 @@ Partial Public Class CannonGameWindow
                     Else
                         End
                     End If
-                    timer.Stop()
+                    Exit Sub
                 End If
 
                 i += 1
@@ -91,6 +92,7 @@ Partial Public Class CannonGameWindow
                     If arrow.Margin.Bottom <= 10 And arrow.Margin.Left >= battleField.Width - bound - 13 And arrow.Margin.Left <= battleField.Width - bound + 13 Then
                         i = 0
                         arrow.Visibility = Visibility.Hidden
+                        timer.Stop()
                         good.Play()
                         If MsgBox("You win!" & vbCrLf & "Play again?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             leftToRight = True
@@ -101,7 +103,7 @@ Partial Public Class CannonGameWindow
                         Else
                             End
                         End If
-
+                        Exit Sub
                     End If
 
                     i += 1
