@@ -15,14 +15,14 @@ Partial Public Class CannonGameWindow
     Inherits System.Windows.Window
     Friend WithEvents dispatch1 As Dispatcher = Dispatcher.CurrentDispatcher
     Friend WithEvents timer As New DispatcherTimer(DispatcherPriority.Normal, dispatch1)
-    Dim v As New TrajectoryCalculator
-    Dim t As New List(Of TrajectoryCalculator.locations_per_sec)
+    Dim trajectory As New TrajectoryCalculator
+    Dim shotPath As New List(Of TrajectoryCalculator.locations_per_sec)
     Dim i As Integer = 0
     ''' <summary>
     ''' This flag is shared by both text boxes, so only one "Please enter a number." box shows until
     ''' a valid number is typed.
     ''' </summary>
-    Dim u As Boolean = False
+    Dim warnedNotNumber As Boolean = False
     Dim leftToRight As Boolean = True
     Dim good As New SoundPlayer(My.Resources.tada)
     Dim bound As Double
@@ -34,7 +34,7 @@ Partial Public Class CannonGameWindow
         cannonbox2.Margin = New Thickness(0, 0, bound, 0)
     End Sub
     Private Sub fire_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles fire.Click
-        t = v.location_times(5)
+        shotPath = trajectory.location_times(5)
         arrow.Visibility = Visibility.Visible
         ' Each tick advances the shot by one precomputed path point.
         timer.Interval = TimeSpan.FromSeconds(0.01)
@@ -45,9 +45,9 @@ Partial Public Class CannonGameWindow
 
         If leftToRight = False Then
             ' Running out of path points is a miss, and the turn passes to the other player.
-            If Not i >= t.Count Then
+            If Not i >= shotPath.Count Then
 
-                arrow.Margin = New Thickness(0, 0, t(i).XLoc + bound, t(i).YLoc)
+                arrow.Margin = New Thickness(0, 0, shotPath(i).XLoc + bound, shotPath(i).YLoc)
                 ' The shot is right-anchored here, so the right margin mirrors the path leftward.
                 ' A hit is within 10 of the ground and within 13 of the left cannon, measured from
                 ' the right edge. With width 500 and bound 40, the right margin must fall between
@@ -84,9 +84,9 @@ Partial Public Class CannonGameWindow
             End If
         Else
             If leftToRight = True Then
-                If Not i >= t.Count Then
+                If Not i >= shotPath.Count Then
 
-                    arrow.Margin = New Thickness(t(i).XLoc + bound, 0, 0, t(i).YLoc)
+                    arrow.Margin = New Thickness(shotPath(i).XLoc + bound, 0, 0, shotPath(i).YLoc)
                     ' This mirrors the right-to-left test. With bound 40, a hit needs a left
                     ' margin between 447 and 473.
                     If arrow.Margin.Bottom <= 10 And arrow.Margin.Left >= battleField.Width - bound - 13 And arrow.Margin.Left <= battleField.Width - bound + 13 Then
@@ -133,16 +133,16 @@ Partial Public Class CannonGameWindow
     End Sub
     Private Sub angle_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs) Handles angle.TextChanged
         If IsNumeric(angle.Text) Then
-            v.angle = CType(angle.Text, Double)
+            trajectory.angle = CType(angle.Text, Double)
             ' The rotation is negated because positive RotateTransform angles turn clockwise on
             ' screen. The right barrel takes the same rotation, and its mirrored canvas tilts it
             ' up toward the left.
-            cannonPath1.RenderTransform = New RotateTransform(-v.angle)
-            cannonPath2.RenderTransform = New RotateTransform(-v.angle)
-            u = False
+            cannonPath1.RenderTransform = New RotateTransform(-trajectory.angle)
+            cannonPath2.RenderTransform = New RotateTransform(-trajectory.angle)
+            warnedNotNumber = False
         Else
-            If Not u Then
-                u = True
+            If Not warnedNotNumber Then
+                warnedNotNumber = True
                 MsgBox("Please enter a number.")
             End If
         End If
@@ -150,11 +150,11 @@ Partial Public Class CannonGameWindow
 
     Private Sub speed_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs) Handles speed.TextChanged
         If IsNumeric(speed.Text) Then
-            v.speed = CType(speed.Text, Double)
-            u = False
+            trajectory.speed = CType(speed.Text, Double)
+            warnedNotNumber = False
         Else
-            If Not u Then
-                u = True
+            If Not warnedNotNumber Then
+                warnedNotNumber = True
                 MsgBox("Please enter a number.")
             End If
         End If

@@ -1,8 +1,8 @@
 Public Class TrajectoryCalculatorTests
     <Fact>
     Public Sub PathStartsAtTheMouthStepsByOneNthSecondAndLandsWhereProjectileMotionPutsIt()
-        Dim v As New TrajectoryCalculator With {.angle = 45, .speed = 50}
-        Dim path = v.location_times(5)
+        Dim trajectory As New TrajectoryCalculator With {.angle = 45, .speed = 50}
+        Dim path = trajectory.location_times(5)
         Dim vx = 50 * Math.Cos(Math.PI / 4)
         ' Flight time 2·50·sin45°/9.8 ≈ 7.215 s, so the first point at or below the ground is k = 37.
         Assert.Equal(38, path.Count)
@@ -17,10 +17,10 @@ Public Class TrajectoryCalculatorTests
 
     <Fact>
     Public Sub PathEndsAtTheFirstPointAtOrBelowTheGround()
-        Dim v As New TrajectoryCalculator With {.angle = 0, .speed = 50}
-        Assert.Equal(2, v.location_times(5).Count)
-        v.angle = 90
-        Dim path = v.location_times(5)
+        Dim trajectory As New TrajectoryCalculator With {.angle = 0, .speed = 50}
+        Assert.Equal(2, trajectory.location_times(5).Count)
+        trajectory.angle = 90
+        Dim path = trajectory.location_times(5)
         ' Straight up at 50 the shot is down again after 10.2 s, first seen at k = 52.
         Assert.Equal(53, path.Count)
         Assert.All(path, Sub(p) Assert.Equal(0, p.XLoc, 9))
